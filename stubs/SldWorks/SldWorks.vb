@@ -129,7 +129,7 @@ Public Class DrawingDoc
     ' Adds a view of the open model with that path, in the configuration active in it now;
     ' Nothing when no such model is open.
     Public Function CreateDrawViewFromModelView3(ByVal modelName As String, ByVal viewName As String, ByVal locX As Double, ByVal locY As Double, ByVal locZ As Double) As View
-        Dim model As ModelDoc2 = SldWorks.Docs.FirstOrDefault(Function(doc) doc.GetPathName() = modelName AndAlso modelName <> "")
+        Dim model As ModelDoc2 = SldWorks.Docs.FirstOrDefault(Function(doc) doc.GetPathName() = modelName)
         If model Is Nothing Then Return Nothing
         Dim view As New View With {.Name = viewName & " " & model.GetActiveConfiguration().Name, .X = locX, .Y = locY}
         Views.Add(view)
