@@ -12,7 +12,11 @@ Public Class main_form
         Dim strListBoxValue As String = Nothing
 
         ' The text is in millimetres and the API places views in metres, so 50 mm becomes 0.05.
-        ' Empty or non-numeric text makes this division throw before SolidWorks is touched.
+        ' Empty or non-numeric text is refused with a message before SolidWorks is touched.
+        If Not IsNumeric(TextBox_rozestup.Text) Then
+            MsgBox("Rozteč musí být číslo v milimetrech." & vbCr & " - nelze pokračovat.")
+            Exit Sub
+        End If
         Dim rozestup As String = (TextBox_rozestup.Text / 1000)
 
         Dim swApp As SldWorks.SldWorks
@@ -128,6 +132,10 @@ Public Class main_form
 
         Dim strListBoxValue As String = Nothing
 
+        If Not IsNumeric(TextBox_rozestup.Text) Then
+            MsgBox("Rozteč musí být číslo v milimetrech." & vbCr & " - nelze pokračovat.")
+            Exit Sub
+        End If
         Dim rozestup As String = (TextBox_rozestup.Text / 1000)
 
         Dim swApp As SldWorks.SldWorks

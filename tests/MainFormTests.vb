@@ -101,17 +101,19 @@ Public Class MainFormTests
     End Sub
 
     <Theory>
-    <InlineData(Nothing, "template.drwdot", False)>
-    <InlineData(Nothing, "template.drwdot", True)>
-    <InlineData("model.sldprt", "missing.drwdot", False)>
-    <InlineData("model.sldprt", "missing.drwdot", True)>
-    <InlineData("drawing.slddrw", "template.drwdot", False)>
-    <InlineData("drawing.slddrw", "template.drwdot", True)>
-    Public Sub CheckedMistakes_ExportNothingAndKeepSavedSpacing(model As String, template As String, trial As Boolean)
+    <InlineData(Nothing, "template.drwdot", "33", False)>
+    <InlineData(Nothing, "template.drwdot", "33", True)>
+    <InlineData("model.sldprt", "missing.drwdot", "33", False)>
+    <InlineData("model.sldprt", "missing.drwdot", "33", True)>
+    <InlineData("drawing.slddrw", "template.drwdot", "33", False)>
+    <InlineData("drawing.slddrw", "template.drwdot", "33", True)>
+    <InlineData("model.sldprt", "template.drwdot", "", False)>
+    <InlineData("model.sldprt", "template.drwdot", "abc", True)>
+    Public Sub CheckedMistakes_ExportNothingAndKeepSavedSpacing(model As String, template As String, spacing As String, trial As Boolean)
         Settings.roztec = "50"
         Settings.Save()
         Dim form = Start(model, "Default", template)
-        form.TextBox_rozestup.Text = "33"
+        form.TextBox_rozestup.Text = spacing
         Click(If(trial, form.Button_test, form.Button_main))
 
         Assert.Empty(IO.Directory.GetFiles(Dir, "*.dxf"))
