@@ -143,7 +143,7 @@ Public Class DrawingDoc
     End Function
 
     ' Writes the sheet's size as the drawing limits and each view as a TEXT entity at its
-    ' position, all in millimetres.
+    ' position, all in millimetres. A file that can't be written is reported by returning False.
     Public Overrides Function SaveAs3(ByVal newName As String, ByVal saveAsVersion As Integer, ByVal options As Integer) As Boolean
         Dim dxf As New Text.StringBuilder()
         Dim add = Sub(code As Integer, value As Object) dxf.Append(code).Append(vbCrLf).Append(Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)).Append(vbCrLf)
@@ -158,7 +158,11 @@ Public Class DrawingDoc
             add(40, 2.5) : add(1, view.Name)
         Next
         add(0, "ENDSEC") : add(0, "EOF")
-        IO.File.WriteAllText(newName, dxf.ToString(), Text.Encoding.ASCII)
+        Try
+            IO.File.WriteAllText(newName, dxf.ToString(), Text.Encoding.ASCII)
+        Catch ex As Exception When TypeOf ex Is IO.IOException OrElse TypeOf ex Is UnauthorizedAccessException
+            Return False
+        End Try
         Return True
     End Function
 
