@@ -100,7 +100,7 @@ Public Class main_form
 
             ' Each DXF is named after its configuration and written beside the model file.
             stat2 = swModel.SaveAs3(dir & ConfigName & ".dxf", 0, 0)
-            TextBox_log.Text = TextBox_log.Text & vbNewLine & "export : " & dir & ConfigName & ".dxf"
+            TextBox_log.Text = TextBox_log.Text & vbNewLine & If(stat2, "export : ", "chyba exportu : ") & dir & ConfigName & ".dxf"
             ' The loop blocks the UI thread, so the log is repainted by hand after each export.
             TextBox_log.Refresh()
             swApp.CloseDoc("")
@@ -200,7 +200,7 @@ Public Class main_form
         ' The test drawing is left open for inspection, and the closing message asks the user to
         ' close it.
         stat2 = swModel.SaveAs3(dir & ConfigName & ".dxf", 0, 0)
-        TextBox_log.Text = TextBox_log.Text & vbNewLine & "export : " & dir & ConfigName & ".dxf"
+        TextBox_log.Text = TextBox_log.Text & vbNewLine & If(stat2, "export : ", "chyba exportu : ") & dir & ConfigName & ".dxf"
         If stat2 Then
         End If
 
