@@ -17,7 +17,7 @@ Public Class main_form
             MsgBox("Rozteč musí být číslo v milimetrech." & vbCr & " - nelze pokračovat.")
             Exit Sub
         End If
-        Dim rozestup As String = (TextBox_rozestup.Text / 1000)
+        Dim rozestup As Double = TextBox_rozestup.Text / 1000
 
         Dim swApp As SldWorks.SldWorks
         Dim swModel As SldWorks.ModelDoc2
@@ -136,7 +136,7 @@ Public Class main_form
             MsgBox("Rozteč musí být číslo v milimetrech." & vbCr & " - nelze pokračovat.")
             Exit Sub
         End If
-        Dim rozestup As String = (TextBox_rozestup.Text / 1000)
+        Dim rozestup As Double = TextBox_rozestup.Text / 1000
 
         Dim swApp As SldWorks.SldWorks
         Dim swModel As SldWorks.ModelDoc2
