@@ -114,8 +114,6 @@ Public Class main_form
         swApp = Nothing
 
         TextBox_log.Text = TextBox_log.Text & vbNewLine & "Export dokončen."
-        If stat2 Then
-        End If
 
         ' The spacing is stored only after a finished run. An early exit keeps the previous value.
         My.Settings.roztec = TextBox_rozestup.Text
@@ -201,8 +199,6 @@ Public Class main_form
         ' close it.
         stat2 = swModel.SaveAs3(dir & ConfigName & ".dxf", 0, 0)
         TextBox_log.Text = TextBox_log.Text & vbNewLine & If(stat2, "export : ", "chyba exportu : ") & dir & ConfigName & ".dxf"
-        If stat2 Then
-        End If
 
         swModel = Nothing
         swApp = Nothing
