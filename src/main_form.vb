@@ -6,7 +6,7 @@ Public Class main_form
         Dim ConfigName As String = Nothing
         Dim CurrFilePath As String = Nothing
         Dim dir As String = Nothing
-        Dim stat2 As Boolean
+        Dim boolSaveStat As Boolean
 
         Dim ListBoxArray As Object
         Dim strListBoxValue As String = Nothing
@@ -99,8 +99,8 @@ Public Class main_form
             swModel.ViewZoomtofit2()
 
             ' Each DXF is named after its configuration and written beside the model file.
-            stat2 = swModel.SaveAs3(dir & ConfigName & ".dxf", 0, 0)
-            TextBox_log.Text = TextBox_log.Text & vbNewLine & If(stat2, "export : ", "chyba exportu : ") & dir & ConfigName & ".dxf"
+            boolSaveStat = swModel.SaveAs3(dir & ConfigName & ".dxf", 0, 0)
+            TextBox_log.Text = TextBox_log.Text & vbNewLine & If(boolSaveStat, "export : ", "chyba exportu : ") & dir & ConfigName & ".dxf"
             ' The loop blocks the UI thread, so the log is repainted by hand after each export.
             TextBox_log.Refresh()
             swApp.CloseDoc("")
@@ -126,7 +126,7 @@ Public Class main_form
         Dim ConfigName As String = Nothing
         Dim CurrFilePath As String = Nothing
         Dim dir As String = Nothing
-        Dim stat2 As Boolean
+        Dim boolSaveStat As Boolean
 
         Dim strListBoxValue As String = Nothing
 
@@ -197,8 +197,8 @@ Public Class main_form
 
         ' The test drawing is left open for inspection, and the closing message asks the user to
         ' close it.
-        stat2 = swModel.SaveAs3(dir & ConfigName & ".dxf", 0, 0)
-        TextBox_log.Text = TextBox_log.Text & vbNewLine & If(stat2, "export : ", "chyba exportu : ") & dir & ConfigName & ".dxf"
+        boolSaveStat = swModel.SaveAs3(dir & ConfigName & ".dxf", 0, 0)
+        TextBox_log.Text = TextBox_log.Text & vbNewLine & If(boolSaveStat, "export : ", "chyba exportu : ") & dir & ConfigName & ".dxf"
 
         swModel = Nothing
         swApp = Nothing
