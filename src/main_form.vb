@@ -8,8 +8,8 @@ Public Class main_form
         Dim dir As String = Nothing
         Dim boolSaveStat As Boolean
 
-        Dim ListBoxArray As Object
-        Dim strListBoxValue As String = Nothing
+        Dim ConfigNameArray As Object
+        Dim strConfigNameValue As String = Nothing
 
         ' The text is in millimetres and the API places views in metres, so 50 mm becomes 0.05.
         ' Empty or non-numeric text is refused with a message before SolidWorks is touched.
@@ -63,16 +63,16 @@ Public Class main_form
 
         ConfigName = swConfig.Name
 
-        ListBoxArray = swModel.GetConfigurationNames()
+        ConfigNameArray = swModel.GetConfigurationNames()
 
-        For lng = 0 To UBound(ListBoxArray)
+        For lng = 0 To UBound(ConfigNameArray)
 
-            strListBoxValue = ListBoxArray(lng)
-            swConfig = swModel.GetConfigurationByName(strListBoxValue)
+            strConfigNameValue = ConfigNameArray(lng)
+            swConfig = swModel.GetConfigurationByName(strConfigNameValue)
 
             ' The configuration must be shown before the drawing is created so the views reflect
             ' it.
-            boolstatus = swModel.ShowConfiguration2(strListBoxValue)
+            boolstatus = swModel.ShowConfiguration2(strConfigNameValue)
 
             swConfig = swModel.GetActiveConfiguration
             ConfigName = swConfig.Name
@@ -128,7 +128,7 @@ Public Class main_form
         Dim dir As String = Nothing
         Dim boolSaveStat As Boolean
 
-        Dim strListBoxValue As String = Nothing
+        Dim strConfigNameValue As String = Nothing
 
         If Not IsNumeric(TextBox_rozestup.Text) Then
             MsgBox("Rozteč musí být číslo v milimetrech." & vbCr & " - nelze pokračovat.")
