@@ -128,8 +128,6 @@ Public Class main_form
         Dim dir As String = Nothing
         Dim boolSaveStat As Boolean
 
-        Dim strConfigNameValue As String = Nothing
-
         If Not IsNumeric(TextBox_rozestup.Text) Then
             MsgBox("Rozteč musí být číslo v milimetrech." & vbCr & " - nelze pokračovat.")
             Exit Sub
